@@ -286,6 +286,12 @@ Public Class TaskPane
 
 #Region " Component Updaters "
 
+    Private Sub UpdateDisplayStyles()
+        ' UpdateCaptionStyle ends in UpdateDropdownSize, which gives the pages the navigation style.
+        m_NavigationPanelAppearance.Style = m_NavigationStyle
+        UpdateCaptionStyle()
+    End Sub
+
     Private Sub UpdateCaptionStyle()
         Dim caption As String = "No Tools Yet"
         If m_TaskPanePages.Count > 0 Then
@@ -394,13 +400,13 @@ Public Class TaskPane
                 btnToolTaskTools.Enabled = False
                 m_IsClearingCollection = False
 
-            Case CollectionChangeType.Add
+            Case CollectionChangeType.Insert
                 CreateTaskPanePage(e.Index, e.Pane)
 
             Case CollectionChangeType.Remove
                 RemoveTaskPanePage(e.Pane)
 
-            Case CollectionChangeType.Refresh
+            Case CollectionChangeType.Set
                 ' Refresh only copies the page's caption and image onto its menu item.
                 e.Pane.MenuItem.Text = e.Pane.Caption
                 e.Pane.MenuItem.Image = e.Pane.CaptionImage
