@@ -18,6 +18,14 @@ Public Class NavigationPanelAppearance
     ''' </summary>
     Private m_CornerRadius As Ascend.CornerRadius
 
+    ''' <summary>
+    ''' TaskPane hands in its nav button panel, whose starting radius is the Office2003 one.
+    ''' </summary>
+    Friend Sub New(ByVal navPanel As GradientPanel)
+        m_NavPanel = navPanel
+        m_CornerRadius = navPanel.CornerRadius
+    End Sub
+
 #Region "NavPanel Properties"
 
     ''' <summary>

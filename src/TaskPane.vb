@@ -30,21 +30,38 @@ Public Class TaskPane
 
     Friend Shared NavigationAreaSize As Size
     Private m_HardMinimumSize As Size
-    Private m_NavigationStyle As DisplayStyle
-    Private m_CaptionStyle As DisplayStyle
+    Private m_NavigationStyle As DisplayStyle = DisplayStyle.Office2003
+    Private m_CaptionStyle As DisplayStyle = DisplayStyle.Office2003
     Private m_TaskPanePages As TaskPanePageCollection
     Private m_NavigationPanelAppearance As NavigationPanelAppearance
     Private m_HomePane As TaskPanePage
     ''' <summary>
-    ''' Holds the position of the selected item in the dropdown, not in the page collection.
-    ''' SelectedPage uses it to read the collection.
+    ''' Holds the position of the selected item in the dropdown, which keeps the order of the page
+    ''' collection. SelectedPage uses it to read the collection.
     ''' </summary>
     Private m_CurrentIndex As Integer
     ''' <summary>
-    ''' True only while the Clear branch removes page controls, so OnControlRemoved does not remove
-    ''' those pages from the collection a second time while it is being cleared.
+    ''' True only while the Clear branch or RemoveTaskPanePage removes page controls, so
+    ''' OnControlRemoved does not remove those pages from the collection a second time while the
+    ''' collection is changing them.
     ''' </summary>
     Private m_IsClearingCollection As Boolean
+
+#End Region
+
+#Region " Constructor "
+
+    Public Sub New()
+        ' The collection must exist before InitializeComponent, whose first resize walks it.
+        m_TaskPanePages = New TaskPanePageCollection
+        AddHandler m_TaskPanePages.CollectionChanged, AddressOf TaskPaneToolCollectionChanged
+        InitializeComponent()
+        m_HardMinimumSize = MyBase.MinimumSize
+        NavigationAreaSize = pnlNavButtons.Size
+        m_NavigationPanelAppearance = New NavigationPanelAppearance(pnlNavButtons)
+        ShowImageColumnInDropdown = False
+        UpdateDisplayStyles()
+    End Sub
 
 #End Region
 
@@ -299,11 +316,11 @@ Public Class TaskPane
             caption = m_TaskPanePages(m_CurrentIndex).Caption
         End If
         Select Case m_CaptionStyle
-            Case DisplayStyle.Office2003
+            Case DisplayStyle.OfficeXP
                 lblToolTaskCaption.Text = caption
                 btnToolTaskTools.Text = ""
                 btnToolTaskTools.AutoSize = True
-            Case DisplayStyle.OfficeXP
+            Case DisplayStyle.Office2003
                 btnToolTaskTools.Text = caption
                 lblToolTaskCaption.Text = ""
                 btnToolTaskTools.AutoSize = False
@@ -322,16 +339,16 @@ Public Class TaskPane
             ' it is 53, so a 247-wide strip gives 247-53-1 = 193.
             Dim delta As Integer = btnToolBack.Width + btnToolBack.Margin.Horizontal + btnToolForward.Width + btnToolForward.Margin.Horizontal + lblToolTaskCaption.Width + lblToolTaskCaption.Margin.Horizontal + btnClose.Width
 
-            If Not btnToolBack.Visible Then
+            If Not btnToolBack.Available Then
                 delta -= btnToolBack.Width + btnToolBack.Margin.Horizontal
             End If
-            If Not btnToolForward.Visible Then
+            If Not btnToolForward.Available Then
                 delta -= btnToolForward.Width + btnToolForward.Margin.Horizontal
             End If
-            If Not lblToolTaskCaption.Visible Then
+            If Not lblToolTaskCaption.Available Then
                 delta -= lblToolTaskCaption.Width
             End If
-            If Not btnClose.Visible Then
+            If Not btnClose.Available Then
                 delta -= btnClose.Width
             End If
 
@@ -415,7 +432,9 @@ Public Class TaskPane
     End Sub
 
     Private Sub RemoveTaskPanePage(ByVal pane As TaskPanePage)
+        m_IsClearingCollection = True
         Me.Controls.Remove(pane)
+        m_IsClearingCollection = False
         ' The handlers are detached so that later caption changes on a removed page never reach
         ' the dropdown.
         RemoveHandler pane.CaptionChanged, AddressOf PageCaptionChanged
@@ -465,7 +484,7 @@ Public Class TaskPane
         Me.Controls.Add(item)
         ' Puts the page at z-order position idx among the child controls.
         Me.Controls.SetChildIndex(item, idx)
-        btnToolTaskTools.DropDownItems.Add(newMenuItem)
+        btnToolTaskTools.DropDownItems.Insert(idx, newMenuItem)
         btnToolTaskTools.Enabled = True
         ' Keeps the nav panel above the newly added page.
         pnlNavButtons.BringToFront()

@@ -36,7 +36,7 @@ Public Class TaskPanePage
     ''' Key is not checked for uniqueness here.
     ''' </summary>
     Private m_Key As String
-    Private m_Caption As String
+    Private m_Caption As String = ""
     Private m_CaptionImage As Image
     Private m_MenuItem As ToolStripMenuItem
     ''' <summary>
@@ -47,7 +47,15 @@ Public Class TaskPanePage
     ''' Holds the radius used outside OfficeXP. It is kept while in OfficeXP, so switching the style
     ''' back restores it.
     ''' </summary>
-    Private m_CornerRadius As CornerRadius
+    Private m_CornerRadius As New CornerRadius(0, 0, 8, 8)
+
+#End Region
+
+#Region " Constructor "
+
+    Public Sub New()
+        Me.Dock = DockStyle.Fill
+    End Sub
 
 #End Region
 
