@@ -1,0 +1,91 @@
+''' <summary>
+''' The Windows Forms designer host's part, and no more: a DesignSurface whose root form holds a
+''' TaskPane, a property grid that follows the selection, a menu of the selected component's verbs
+''' and action-list methods, and a second property grid on its first action list in place of the
+''' smart-tag panel.
+''' </summary>
+Public Class DesignHost
+
+    Public ReadOnly Window As New Form With {.Text = "TaskPane design mode", .ClientSize = New Size(900, 560)}
+    Public ReadOnly Surface As DesignSurface
+    Public ReadOnly Host As IDesignerHost
+    Public ReadOnly Pane As TaskPane
+    Private ReadOnly m_Selection As ISelectionService
+    Private ReadOnly m_Actions As New ToolStripMenuItem("Actions")
+    Private ReadOnly m_PropertyGrid As New PropertyGrid With {.Dock = DockStyle.Fill}
+    Private ReadOnly m_SmartTagGrid As New PropertyGrid With {.Dock = DockStyle.Bottom, .Height = 240, .ToolbarVisible = False}
+
+    Public Sub New()
+        Dim services As New ServiceContainer
+        services.AddService(GetType(INameCreationService), New NameCreationService)
+        Surface = New DesignSurface(services)
+        Surface.BeginLoad(GetType(Form))
+        Host = DirectCast(Surface.GetService(GetType(IDesignerHost)), IDesignerHost)
+        Dim root As Form = DirectCast(Host.RootComponent, Form)
+        root.ClientSize = New Size(300, 420)
+        Pane = DirectCast(Host.CreateComponent(GetType(TaskPane)), TaskPane)
+        Pane.Dock = DockStyle.Fill
+        root.Controls.Add(Pane)
+
+        Dim view As Control = DirectCast(Surface.View, Control)
+        view.Dock = DockStyle.Fill
+        Dim side As New Panel With {.Dock = DockStyle.Right, .Width = 320}
+        side.Controls.Add(m_PropertyGrid)
+        side.Controls.Add(m_SmartTagGrid)
+        Dim menu As New MenuStrip
+        menu.Items.Add(m_Actions)
+        Window.Controls.Add(view)
+        Window.Controls.Add(side)
+        Window.Controls.Add(menu)
+        Window.MainMenuStrip = menu
+
+        m_Selection = DirectCast(Surface.GetService(GetType(ISelectionService)), ISelectionService)
+        AddHandler m_Selection.SelectionChanged, AddressOf SelectionChanged
+        m_Selection.SetSelectedComponents(New Object() {Pane})
+    End Sub
+
+    Private Sub SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Dim component As IComponent = TryCast(m_Selection.PrimarySelection, IComponent)
+        m_PropertyGrid.SelectedObject = component
+        m_Actions.DropDownItems.Clear()
+        m_SmartTagGrid.SelectedObject = Nothing
+        Dim designer As ComponentDesigner = If(component Is Nothing, Nothing, TryCast(Host.GetDesigner(component), ComponentDesigner))
+        If designer Is Nothing Then Exit Sub
+        For Each verb As DesignerVerb In designer.Verbs
+            Dim chosen As DesignerVerb = verb
+            m_Actions.DropDownItems.Add(verb.Text, Nothing, Sub(s, args) chosen.Invoke())
+        Next
+        For Each list As DesignerActionList In designer.ActionLists
+            For Each item As DesignerActionItem In list.GetSortedActionItems()
+                Dim method As DesignerActionMethodItem = TryCast(item, DesignerActionMethodItem)
+                If method IsNot Nothing Then m_Actions.DropDownItems.Add(method.DisplayName, Nothing, Sub(s, args) method.Invoke())
+            Next
+        Next
+        If designer.ActionLists.Count > 0 Then m_SmartTagGrid.SelectedObject = designer.ActionLists(0)
+    End Sub
+
+    ''' <summary>
+    ''' Names new components as a designer does: the type name and the first number not yet taken.
+    ''' </summary>
+    Private Class NameCreationService
+        Implements INameCreationService
+
+        Public Function CreateName(ByVal container As IContainer, ByVal dataType As Type) As String Implements INameCreationService.CreateName
+            Dim number As Integer = 1
+            Do While container.Components(dataType.Name & number) IsNot Nothing
+                number += 1
+            Loop
+            Return dataType.Name & number
+        End Function
+
+        Public Function IsValidName(ByVal name As String) As Boolean Implements INameCreationService.IsValidName
+            Return Not String.IsNullOrEmpty(name) AndAlso Char.IsLetter(name(0))
+        End Function
+
+        Public Sub ValidateName(ByVal name As String) Implements INameCreationService.ValidateName
+            If Not IsValidName(name) Then Throw New ArgumentException("Not a valid name: " & name)
+        End Sub
+
+    End Class
+
+End Class
