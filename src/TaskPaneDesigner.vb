@@ -61,8 +61,10 @@ Public Class TaskPaneActionList
         Dim transaction As DesignerTransaction
         Dim newPage As TaskPanePage
 
-        designerHost = CType(GetService(GetType(IDesignerHost)), IDesignerHost)
-        changeService = CType(GetService(GetType(IComponentChangeService)), IComponentChangeService)
+        ' The services come from the pane's site, as DesignerActionList.GetService gives them on
+        ' .NET; Mono's GetService returns Nothing.
+        designerHost = CType(m_TaskPane.Site.GetService(GetType(IDesignerHost)), IDesignerHost)
+        changeService = CType(m_TaskPane.Site.GetService(GetType(IComponentChangeService)), IComponentChangeService)
         ' The transaction groups creating the page and adding it, so one undo reverts both.
         transaction = designerHost.CreateTransaction("Add Task Page")
         ' CreateComponent sites the new page and gives it a designer name.
