@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 ''' <summary>
 ''' The Windows Forms designer host's part, and no more: a DesignSurface whose root form holds a
 ''' TaskPane, a property grid that follows the selection, a menu of the selected component's verbs
@@ -11,9 +13,9 @@ Public Class DesignHost
     Public ReadOnly Host As IDesignerHost
     Public ReadOnly Pane As TaskPane
     Private ReadOnly m_Selection As ISelectionService
-    Private ReadOnly m_Actions As New ToolStripMenuItem("Actions")
+    Public ReadOnly Actions As New ToolStripMenuItem("Actions")
     Private ReadOnly m_PropertyGrid As New PropertyGrid With {.Dock = DockStyle.Fill}
-    Private ReadOnly m_SmartTagGrid As New PropertyGrid With {.Dock = DockStyle.Bottom, .Height = 240, .ToolbarVisible = False}
+    Public ReadOnly SmartTagGrid As New PropertyGrid With {.Dock = DockStyle.Bottom, .Height = 240, .ToolbarVisible = False}
 
     Public Sub New()
         Dim services As New ServiceContainer
@@ -31,9 +33,9 @@ Public Class DesignHost
         view.Dock = DockStyle.Fill
         Dim side As New Panel With {.Dock = DockStyle.Right, .Width = 320}
         side.Controls.Add(m_PropertyGrid)
-        side.Controls.Add(m_SmartTagGrid)
+        side.Controls.Add(SmartTagGrid)
         Dim menu As New MenuStrip
-        menu.Items.Add(m_Actions)
+        menu.Items.Add(Actions)
         Window.Controls.Add(view)
         Window.Controls.Add(side)
         Window.Controls.Add(menu)
@@ -47,21 +49,24 @@ Public Class DesignHost
     Private Sub SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
         Dim component As IComponent = TryCast(m_Selection.PrimarySelection, IComponent)
         m_PropertyGrid.SelectedObject = component
-        m_Actions.DropDownItems.Clear()
-        m_SmartTagGrid.SelectedObject = Nothing
+        Actions.DropDownItems.Clear()
+        SmartTagGrid.SelectedObject = Nothing
         Dim designer As ComponentDesigner = If(component Is Nothing, Nothing, TryCast(Host.GetDesigner(component), ComponentDesigner))
         If designer Is Nothing Then Exit Sub
         For Each verb As DesignerVerb In designer.Verbs
             Dim chosen As DesignerVerb = verb
-            m_Actions.DropDownItems.Add(verb.Text, Nothing, Sub(s, args) chosen.Invoke())
+            Actions.DropDownItems.Add(verb.Text, Nothing, Sub(s, args) chosen.Invoke())
         Next
         For Each list As DesignerActionList In designer.ActionLists
+            Dim owner As DesignerActionList = list
             For Each item As DesignerActionItem In list.GetSortedActionItems()
+                ' Mono leaves DesignerActionMethodItem.Invoke unimplemented, so the host calls the
+                ' list's method by its name, as the smart-tag panel does.
                 Dim method As DesignerActionMethodItem = TryCast(item, DesignerActionMethodItem)
-                If method IsNot Nothing Then m_Actions.DropDownItems.Add(method.DisplayName, Nothing, Sub(s, args) method.Invoke())
+                If method IsNot Nothing Then Actions.DropDownItems.Add(method.DisplayName, Nothing, Sub(s, args) owner.GetType().GetMethod(method.MemberName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(owner, Nothing))
             Next
         Next
-        If designer.ActionLists.Count > 0 Then m_SmartTagGrid.SelectedObject = designer.ActionLists(0)
+        If designer.ActionLists.Count > 0 Then SmartTagGrid.SelectedObject = designer.ActionLists(0)
     End Sub
 
     ''' <summary>
