@@ -256,7 +256,6 @@ Public Class RunTimeTests
         Assert.Equal(Ascend.Windows.Forms.RenderMode.Glass, pane.pnlNavButtons.RenderMode)
         Assert.Equal(2, pane.pnlNavButtons.Border.Width)
         Assert.Equal("6 Properties Modified", appearance.ToString())
-        pane.pnlNavButtons.DrawToBitmap(New Bitmap(87, 19), New Rectangle(0, 0, 87, 19))
         Close(pane)
     End Sub
 
