@@ -96,7 +96,7 @@ Namespace Ascend.Windows.Forms
             End If
             If m_ShowBorderOnHighlight Then width = Math.Max(1, width)
             If HighlightBorder Then Return New Color() {m_HighlightGradientHighColor, m_HighlightGradientLowColor}
-            Return New Color() {BorderColor.Color, BorderColor.Color}
+            Return colors
         End Function
 
         Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
