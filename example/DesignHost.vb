@@ -2,7 +2,8 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The Windows Forms designer host's part, and no more: a DesignSurface whose root form holds a
-''' TaskPane, a property grid that follows the selection, a menu of the selected component's verbs
+''' TaskPane, a list of the design's components that selects and follows the selection, a property
+''' grid that follows the selection, a menu of the selected component's verbs
 ''' and action-list methods, and a second property grid on its first action list in place of the
 ''' smart-tag panel.
 ''' </summary>
@@ -14,6 +15,7 @@ Public Class DesignHost
     Public ReadOnly Pane As TaskPane
     Private ReadOnly m_Selection As ISelectionService
     Public ReadOnly Actions As New ToolStripMenuItem("Actions")
+    Private ReadOnly m_Components As New ComboBox With {.Dock = DockStyle.Top, .DropDownStyle = ComboBoxStyle.DropDownList}
     Private ReadOnly m_PropertyGrid As New PropertyGrid With {.Dock = DockStyle.Fill}
     Public ReadOnly SmartTagGrid As New PropertyGrid With {.Dock = DockStyle.Bottom, .Height = 240, .ToolbarVisible = False}
 
@@ -34,6 +36,7 @@ Public Class DesignHost
         Dim side As New Panel With {.Dock = DockStyle.Right, .Width = 320}
         side.Controls.Add(m_PropertyGrid)
         side.Controls.Add(SmartTagGrid)
+        side.Controls.Add(m_Components)
         Dim menu As New MenuStrip
         menu.Items.Add(Actions)
         Window.Controls.Add(view)
@@ -43,12 +46,34 @@ Public Class DesignHost
 
         m_Selection = DirectCast(Surface.GetService(GetType(ISelectionService)), ISelectionService)
         AddHandler m_Selection.SelectionChanged, AddressOf SelectionChanged
+        Dim changes As IComponentChangeService = DirectCast(Surface.GetService(GetType(IComponentChangeService)), IComponentChangeService)
+        AddHandler changes.ComponentAdded, Sub(s, args) FillComponentList(Nothing)
+        AddHandler changes.ComponentRemoved, Sub(s, args) FillComponentList(args.Component)
+        AddHandler m_Components.SelectionChangeCommitted, Sub(s, args) m_Selection.SetSelectedComponents(New Object() {Host.Container.Components(CStr(m_Components.SelectedItem))})
+        FillComponentList(Nothing)
         m_Selection.SetSelectedComponents(New Object() {Pane})
+    End Sub
+
+    ''' <summary>
+    ''' Fills the component list again by site name, leaving out a component that is being removed.
+    ''' </summary>
+    Private Sub FillComponentList(ByVal removed As IComponent)
+        m_Components.Items.Clear()
+        For Each component As IComponent In Host.Container.Components
+            If component IsNot removed Then m_Components.Items.Add(component.Site.Name)
+        Next
+        ShowSelection()
+    End Sub
+
+    Private Sub ShowSelection()
+        Dim component As IComponent = TryCast(m_Selection.PrimarySelection, IComponent)
+        m_Components.SelectedItem = If(component Is Nothing OrElse component.Site Is Nothing, Nothing, component.Site.Name)
     End Sub
 
     Private Sub SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
         Dim component As IComponent = TryCast(m_Selection.PrimarySelection, IComponent)
         m_PropertyGrid.SelectedObject = component
+        ShowSelection()
         Actions.DropDownItems.Clear()
         SmartTagGrid.SelectedObject = Nothing
         Dim designer As ComponentDesigner = If(component Is Nothing, Nothing, TryCast(Host.GetDesigner(component), ComponentDesigner))
