@@ -410,12 +410,19 @@ Public Class TaskPane
                 m_IsClearingCollection = True
                 For Each Item As TaskPanePage In m_TaskPanePages
                     Me.Controls.Remove(Item)
+                    RemoveHandler Item.CaptionChanged, AddressOf PageCaptionChanged
+                    RemoveHandler Item.CaptionImageChanged, AddressOf PageCaptionImageChanged
                 Next
                 ' The pages' controls come out first and then their menu items, all while the
                 ' reentry flag is set.
                 btnToolTaskTools.DropDownItems.Clear()
                 btnToolTaskTools.Enabled = False
                 m_IsClearingCollection = False
+                ' As when the last page is removed: no caption, and the nav panel back on the control.
+                UpdateCaption("No Tools Yet", Nothing)
+                pnlNavButtons.Parent = Me
+                pnlNavButtons.BringToFront()
+                pnlNavButtons.Location = New Point(0, btnToolTaskTools.Height)
 
             Case CollectionChangeType.Insert
                 CreateTaskPanePage(e.Index, e.Pane)

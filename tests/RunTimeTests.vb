@@ -171,6 +171,8 @@ Public Class RunTimeTests
         Assert.Equal(0, pane.btnToolTaskTools.DropDownItems.Count)
         Assert.Null(first.Parent)
         Assert.False(pane.btnToolTaskTools.Enabled)
+        Assert.Equal("No Tools Yet", pane.btnToolTaskTools.Text)
+        Assert.Same(pane, pane.pnlNavButtons.Parent)
         Close(pane)
     End Sub
 
