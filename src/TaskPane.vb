@@ -346,7 +346,7 @@ Public Class TaskPane
                 delta -= btnToolForward.Width + btnToolForward.Margin.Horizontal
             End If
             If Not lblToolTaskCaption.Available Then
-                delta -= lblToolTaskCaption.Width
+                delta -= lblToolTaskCaption.Width + lblToolTaskCaption.Margin.Horizontal
             End If
             If Not btnClose.Available Then
                 delta -= btnClose.Width
@@ -497,7 +497,7 @@ Public Class TaskPane
         pnlNavButtons.BringToFront()
         UpdateDropdownSize()
         UpdateNavigationButtonStates()
-        If m_NavigationStyle = DisplayStyle.Office2003 Then
+        If m_CaptionStyle = DisplayStyle.Office2003 Then
             newMenuItem.AutoSize = False
             newMenuItem.Width = btnToolTaskTools.Width - 1
         Else

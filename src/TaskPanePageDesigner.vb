@@ -390,6 +390,7 @@ Public Class TaskPanePageDesigner
         ' DimGray matches the hatch colour, so the label and the border read as one designer
         ' overlay.
         TextRenderer.DrawText(g, infoText, infoFont, Control.ClientRectangle, Color.DimGray, fontTextFormatFlags)
+        infoFont.Dispose()
 
     End Sub
 
