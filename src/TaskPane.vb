@@ -412,6 +412,7 @@ Public Class TaskPane
                     Me.Controls.Remove(Item)
                     RemoveHandler Item.CaptionChanged, AddressOf PageCaptionChanged
                     RemoveHandler Item.CaptionImageChanged, AddressOf PageCaptionImageChanged
+                    RemoveHandler Item.MenuItem.Click, AddressOf TaskMenuItemClicked
                 Next
                 ' The pages' controls come out first and then their menu items, all while the
                 ' reentry flag is set.
