@@ -240,8 +240,7 @@ Public Class TaskPane
         ' the collection stay in step.
         If m_IsClearingCollection Then Exit Sub
         If TypeOf e.Control Is TaskPanePage Then
-            Dim pane As TaskPanePage = DirectCast(e.Control, TaskPanePage)
-            m_TaskPanePages.Remove(pane)
+            m_TaskPanePages.Remove(DirectCast(e.Control, TaskPanePage))
         End If
     End Sub
 

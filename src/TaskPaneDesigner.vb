@@ -263,8 +263,6 @@ Public Class TaskPaneDesigner
         Dim transaction As DesignerTransaction
         Dim newPage As TaskPanePage
 
-        ' This local shadows the Pane property; both refer to the same control.
-        Dim Pane As TaskPane = CType(Control, TaskPane)
         designerHost = CType(GetService(GetType(IDesignerHost)), IDesignerHost)
         changeService = CType(GetService(GetType(IComponentChangeService)), IComponentChangeService)
         ' The transaction groups creating the page and adding it, so one undo reverts both.

@@ -83,7 +83,7 @@ Public Class TaskPanePage
     ''' <remarks>The area above the TaskPanePage.Margin, if any, will default to the Parent.BackColor.</remarks>
     Public Property Style() As DisplayStyle
         Get
-            Return CType(m_Style, DisplayStyle)
+            Return m_Style
         End Get
         Set(ByVal Value As DisplayStyle)
             '-- Only bother if different
@@ -95,8 +95,7 @@ Public Class TaskPanePage
             ' is left untouched.
             If m_Style = DisplayStyle.OfficeXP Then
                 '-- Remove ALL rounding if in lightweight style
-                Dim newRadius As New CornerRadius(0)
-                MyBase.CornerRadius = newRadius
+                MyBase.CornerRadius = New CornerRadius(0)
             Else
                 '-- In Office2003 style round the bottom corners
                 MyBase.CornerRadius = m_CornerRadius
@@ -139,8 +138,7 @@ Public Class TaskPanePage
             ' the style later changes.
             If m_Style = DisplayStyle.OfficeXP Then
                 '-- Remove ALL rounding if in lightweight style
-                Dim newRadius As New CornerRadius(0)
-                MyBase.CornerRadius = newRadius
+                MyBase.CornerRadius = New CornerRadius(0)
             Else
                 '-- In Office2003 style round the bottom corners
                 m_CornerRadius = setValue

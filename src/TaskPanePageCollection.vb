@@ -19,31 +19,27 @@ Public Class TaskPanePageCollection
     Protected Overrides Sub OnInsertComplete(ByVal index As Integer, ByVal value As Object)
         MyBase.OnInsertComplete(index, value)
         ' After insertion, Item(index) is the new page.
-        Dim tp As New TaskPanePageCollectionChangedEventArgs(index, Me.Item(index), CollectionChangeType.Insert)
-        RaiseEvent CollectionChanged(Me, tp)
+        RaiseEvent CollectionChanged(Me, New TaskPanePageCollectionChangedEventArgs(index, Me.Item(index), CollectionChangeType.Insert))
     End Sub
 
     Protected Overrides Sub OnSetComplete(ByVal index As Integer, ByVal oldValue As Object, ByVal newValue As Object)
         MyBase.OnSetComplete(index, oldValue, newValue)
         ' Item(index) now holds newValue. oldValue is not passed to listeners.
-        Dim tp As New TaskPanePageCollectionChangedEventArgs(index, Me.Item(index), CollectionChangeType.Set)
-        RaiseEvent CollectionChanged(Me, tp)
+        RaiseEvent CollectionChanged(Me, New TaskPanePageCollectionChangedEventArgs(index, Me.Item(index), CollectionChangeType.Set))
     End Sub
 
     Protected Overrides Sub OnRemove(ByVal index As Integer, ByVal value As Object)
         MyBase.OnRemove(index, value)
         ' OnRemove runs before the element is taken out, so Item(index) is still the page being
         ' removed and listeners see the unchanged list.
-        Dim tp As New TaskPanePageCollectionChangedEventArgs(index, Me.Item(index), CollectionChangeType.Remove)
-        RaiseEvent CollectionChanged(Me, tp)
+        RaiseEvent CollectionChanged(Me, New TaskPanePageCollectionChangedEventArgs(index, Me.Item(index), CollectionChangeType.Remove))
     End Sub
 
     Protected Overrides Sub OnClear()
         MyBase.OnClear()
         ' Raised before the list is emptied. Index is -1 and Pane is Nothing because a clear has
         ' no single page.
-        Dim tp As New TaskPanePageCollectionChangedEventArgs(-1, Nothing, CollectionChangeType.Clear)
-        RaiseEvent CollectionChanged(Me, tp)
+        RaiseEvent CollectionChanged(Me, New TaskPanePageCollectionChangedEventArgs(-1, Nothing, CollectionChangeType.Clear))
     End Sub
 
     Protected Overrides Sub OnValidate(ByVal value As Object)
