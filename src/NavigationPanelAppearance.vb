@@ -84,7 +84,7 @@ Public Class NavigationPanelAppearance
         If m_Style = DisplayStyle.OfficeXP Then
             Return m_NavPanel.CornerRadius <> New Ascend.CornerRadius(0)
         End If
-        Return m_NavPanel.CornerRadius <> New Ascend.CornerRadius(0, 8, 8, 0)
+        Return m_NavPanel.CornerRadius <> New Ascend.CornerRadius(0, TaskPane.DefaultCornerRadius, TaskPane.DefaultCornerRadius, 0)
     End Function
 
     ''' <summary>

@@ -47,7 +47,7 @@ Public Class TaskPanePage
     ''' Holds the radius used outside OfficeXP. It is kept while in OfficeXP, so switching the style
     ''' back restores it.
     ''' </summary>
-    Private m_CornerRadius As New CornerRadius(0, 0, 8, 8)
+    Private m_CornerRadius As New CornerRadius(0, 0, TaskPane.DefaultCornerRadius, TaskPane.DefaultCornerRadius)
 
 #End Region
 
@@ -119,7 +119,7 @@ Public Class TaskPanePage
         If m_Style = DisplayStyle.OfficeXP Then
             Return (MyBase.CornerRadius <> New CornerRadius(0))
         Else
-            Return (MyBase.CornerRadius <> New CornerRadius(0, 0, 8, 8))
+            Return (MyBase.CornerRadius <> New CornerRadius(0, 0, TaskPane.DefaultCornerRadius, TaskPane.DefaultCornerRadius))
         End If
     End Function 'ShouldSerializeCornerRadius
 
