@@ -54,7 +54,7 @@ Public Class TaskPane
     Public Sub New()
         ' The collection must exist before InitializeComponent, whose first resize walks it.
         m_TaskPanePages = New TaskPanePageCollection
-        AddHandler m_TaskPanePages.CollectionChanged, AddressOf TaskPaneToolCollectionChanged
+        AddHandler m_TaskPanePages.CollectionChanged, AddressOf TaskPanePagesCollectionChanged
         InitializeComponent()
         m_HardMinimumSize = MyBase.MinimumSize
         NavigationAreaSize = pnlNavButtons.Size
@@ -403,7 +403,7 @@ Public Class TaskPane
         End If
     End Sub
 
-    Private Sub TaskPaneToolCollectionChanged(ByVal sender As Object, ByVal e As TaskPanePageCollectionChangedEventArgs)
+    Private Sub TaskPanePagesCollectionChanged(ByVal sender As Object, ByVal e As TaskPanePageCollectionChangedEventArgs)
         Select Case e.ChangeType
             Case CollectionChangeType.Clear
                 m_IsClearingCollection = True
@@ -509,18 +509,18 @@ Public Class TaskPane
     End Sub
 
     Private Sub TaskMenuItemClicked(ByVal sender As Object, ByVal e As EventArgs)
-        Dim tool As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
-        If tool Is Nothing Then Exit Sub
-        Dim theTool As TaskPanePage = TryCast(tool.Tag, TaskPanePage)
-        If theTool Is Nothing Then Exit Sub
-        SelectTaskPanePage(theTool)
+        Dim menuItem As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
+        If menuItem Is Nothing Then Exit Sub
+        Dim page As TaskPanePage = TryCast(menuItem.Tag, TaskPanePage)
+        If page Is Nothing Then Exit Sub
+        SelectTaskPanePage(page)
     End Sub
 
     Private Sub PageCaptionChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim txt As TaskPanePage = TryCast(sender, TaskPanePage)
-        If txt Is Nothing Then Exit Sub
-        If btnToolTaskTools.DropDownItems.IndexOf(txt.MenuItem) = m_CurrentIndex Then
-            UpdateCaption(txt.Caption, txt.CaptionImage)
+        Dim page As TaskPanePage = TryCast(sender, TaskPanePage)
+        If page Is Nothing Then Exit Sub
+        If btnToolTaskTools.DropDownItems.IndexOf(page.MenuItem) = m_CurrentIndex Then
+            UpdateCaption(page.Caption, page.CaptionImage)
             UpdateDropdownSize()
             If Me.DesignMode Then
                 Invalidate()
@@ -529,10 +529,10 @@ Public Class TaskPane
     End Sub
 
     Private Sub PageCaptionImageChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim txt As TaskPanePage = TryCast(sender, TaskPanePage)
-        If txt Is Nothing Then Exit Sub
-        If btnToolTaskTools.DropDownItems.IndexOf(txt.MenuItem) = m_CurrentIndex Then
-            UpdateCaption(txt.Caption, txt.CaptionImage)
+        Dim page As TaskPanePage = TryCast(sender, TaskPanePage)
+        If page Is Nothing Then Exit Sub
+        If btnToolTaskTools.DropDownItems.IndexOf(page.MenuItem) = m_CurrentIndex Then
+            UpdateCaption(page.Caption, page.CaptionImage)
             UpdateDropdownSize()
         End If
     End Sub
