@@ -431,7 +431,7 @@ Public Class TaskPane
                 RemoveTaskPanePage(e.Pane)
 
             Case CollectionChangeType.Set
-                ' Refresh only copies the page's caption and image onto its menu item.
+                ' Set only copies the page's caption and image onto its menu item.
                 e.Pane.MenuItem.Text = e.Pane.Caption
                 e.Pane.MenuItem.Image = e.Pane.CaptionImage
 
